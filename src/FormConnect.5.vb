@@ -585,5 +585,57 @@ Partial Public Class FormConnect
 
     End Sub
 
+    ' The spot server's active spots of the event, as chk_spot_id_json last read them.
+    Private spot_list As New JArray
+
+    Public Sub chk_activator_json()
+        Try
+            Dim activators As JArray = JArray.Parse(client.GetStringAsync("http://api.spotserver.example:3000/event/activators?event_code=" & HttpUtility.UrlEncode(login_code(selected_combo))).Result)
+            station_callsign = activators.Select(Function(a) a.ToString).ToArray
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Public Sub chk_spot_id_json()
+        Try
+            spot_list = JArray.Parse(client.GetStringAsync("http://api.spotserver.example:3000/spot/list?event_code=" & HttpUtility.UrlEncode(login_code(selected_combo))).Result)
+        Catch ex As Exception
+            spot_list = New JArray
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Lists the stations that other operators have on air, as "CALL MODE BAND".
+    ''' </summary>
+    Public Sub chk_OnAir_json()
+        chk_spot_id_json()
+        Dim others = spot_list.Where(Function(s) s.Value(Of String)("operator") <> TxtMyCall.Text).ToArray
+        onair_callsign = others.Select(Function(s) (s.Value(Of String)("station_callsign") & " " & s.Value(Of String)("mode") & " " & s.Value(Of String)("band")).ToUpper).ToArray
+        onair_operator = others.Select(Function(s) s.Value(Of String)("operator")).ToArray
+    End Sub
+
+    Public Sub search_spot_id()
+        chk_spot_id_json()
+        Dim spot = spot_list.FirstOrDefault(Function(s) String.Equals(s.Value(Of String)("station_callsign"), TxtDX.Text, StringComparison.OrdinalIgnoreCase) _
+            AndAlso String.Equals(s.Value(Of String)("band"), LblBand.Text, StringComparison.OrdinalIgnoreCase) _
+            AndAlso String.Equals(s.Value(Of String)("mode"), CboMode.Text, StringComparison.OrdinalIgnoreCase))
+        spot_id_active = If(spot Is Nothing, "", spot("spot_id").ToString)
+    End Sub
+
+    ''' <summary>
+    ''' Mails the text to the address saved for the callsign, through the SMTP server of App.config.
+    ''' </summary>
+    Public Sub SendEmail(body As String, subject As String)
+        If a_email = "" Then Exit Sub
+        Try
+            Using smtp As New SmtpClient, mail As New MailMessage
+                mail.To.Add(a_email)
+                mail.Subject = subject
+                mail.Body = body
+                smtp.Send(mail)
+            End Using
+        Catch ex As Exception
+        End Try
+    End Sub
 
 End Class

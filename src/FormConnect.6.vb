@@ -671,4 +671,77 @@ Partial Public Class FormConnect
         ' Always returns an empty string, so callers get no success flag.
         Return ""
     End Function
+
+    ''' <summary>
+    ''' Keeps the current contact in the activator's CALL_ table: status_data 0 adds it, 1 replaces
+    ''' it and 2 deletes it.
+    ''' </summary>
+    Private Sub Write_LocalDB_log()
+        Dim table As String = "`CALL_" + TxtDX.Text.Replace("`", "``") + "`"
+        Dim sql As String
+        If status_data = 2 Then
+            sql = "DELETE FROM " + table + " WHERE date_qso = @date_qso AND callsign = @callsign AND band = @band"
+        Else
+            sql = If(status_data = 1, "INSERT OR REPLACE", "INSERT") + " INTO " + table + " VALUES (@date_qso, @callsign, @operator, @band, @frequency, @mode, @rst, @my_callsign, @my_rst, @home_call, @stx, @srx, @unixdate)"
+        End If
+        Try
+            Using cnn As New SQLiteConnection(cnString), command As New SQLiteCommand(sql, cnn)
+                Dim qso_time As Date = Date.ParseExact(dateNtime, "yyyyMMddHHmmss", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AssumeUniversal)
+                command.Parameters.AddWithValue("@date_qso", dateNtime)
+                command.Parameters.AddWithValue("@callsign", call_)
+                command.Parameters.AddWithValue("@band", band_)
+                If status_data <> 2 Then
+                    command.Parameters.AddWithValue("@operator", operator_)
+                    command.Parameters.AddWithValue("@frequency", txfreq_)
+                    command.Parameters.AddWithValue("@mode", mode_)
+                    command.Parameters.AddWithValue("@rst", snt_)
+                    command.Parameters.AddWithValue("@my_callsign", mycall_)
+                    command.Parameters.AddWithValue("@my_rst", rcv_)
+                    command.Parameters.AddWithValue("@home_call", TxtMyCall.Text)
+                    command.Parameters.AddWithValue("@stx", sntnr_)
+                    command.Parameters.AddWithValue("@srx", rcvnr_)
+                    command.Parameters.AddWithValue("@unixdate", New DateTimeOffset(qso_time).ToUnixTimeSeconds.ToString)
+                End If
+                cnn.Open()
+                command.ExecuteNonQuery()
+            End Using
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    Private Sub write_forbidden(forbidden_data As String, status_forbidden As Integer)
+        write_text_row("INSERT INTO Forbidden (data_forbidden) VALUES (@data)", forbidden_data)
+    End Sub
+
+    Private Sub write_error(error_data As String, status_error As Integer)
+        write_text_row("INSERT INTO Error_msg (data_error) VALUES (@data)", error_data)
+    End Sub
+
+    ''' <summary>
+    ''' Inserts one text value; a duplicate of the key is dropped, as in write_UnsentQSO.
+    ''' </summary>
+    Private Sub write_text_row(sql As String, data As String)
+        Try
+            Using cnn As New SQLiteConnection(cnString), command As New SQLiteCommand(sql, cnn)
+                command.Parameters.AddWithValue("@data", data)
+                cnn.Open()
+                command.ExecuteNonQuery()
+            End Using
+        Catch ex As SQLiteException
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Runs the statement and returns the affected row count, or the error text.
+    ''' </summary>
+    Public Function ExecNonQuery(sql As String) As String
+        Try
+            Using cnn As New SQLiteConnection(cnString), command As New SQLiteCommand(sql, cnn)
+                cnn.Open()
+                Return command.ExecuteNonQuery().ToString
+            End Using
+        Catch ex As Exception
+            Return ex.Message
+        End Try
+    End Function
 End Class

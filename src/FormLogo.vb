@@ -1,0 +1,2 @@
+Public Class FormLogo
+End Class
