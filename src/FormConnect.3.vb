@@ -215,7 +215,7 @@ Partial Public Class FormConnect
                 adif_line += "<SRX:" & rcvnr_.Length & ">" & rcvnr_ & " "
                 adif_line += "<STATION_CALLSIGN:" & mycall_.Length & ">" & mycall_ & " "
                 adif_line += "<OPERATOR:" & operator_.Length & ">" & operator_ & " "
-                adif_line += "<COMMENT:10>SelnoRio"
+                adif_line += "<COMMENT:8>SelnoRio"
                 adif_line += "<EOR>"
 
                 ' adif_line still holds the full record when Write_LocalDB_log runs and is emptied

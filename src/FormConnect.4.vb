@@ -120,6 +120,7 @@ Partial Public Class FormConnect
 
             Dim reader As New StreamReader(responseStream)
             Dim responseFromServer As String = reader.ReadToEnd
+            response.Close()
         End If
     End Function
 
@@ -455,49 +456,49 @@ Partial Public Class FormConnect
             sw.Close()
         End If
         key_hrdlog = File.ReadAllText(TxtCallSign.Text + "_HRDLOG_key.txt")
-        key_hrdlog = key_hrdlog.Replace(vbCrLf, "")
+        key_hrdlog = key_hrdlog.Replace(Environment.NewLine, "")
 
         If File.Exists(TxtCallSign.Text + "_CLUBLOG_key.txt") = False Then
             Dim sw As New StreamWriter(TxtCallSign.Text + "_CLUBLOG_key.txt")
             sw.Close()
         End If
         key_clublog = File.ReadAllText(TxtCallSign.Text + "_CLUBLOG_key.txt")
-        key_clublog = key_clublog.Replace(vbCrLf, "")
+        key_clublog = key_clublog.Replace(Environment.NewLine, "")
 
         If File.Exists(TxtCallSign.Text + "_email.txt") = False Then
             Dim sw As New StreamWriter(TxtCallSign.Text + "_email.txt")
             sw.Close()
         End If
         a_email = File.ReadAllText(TxtCallSign.Text + "_email.txt")
-        a_email = a_email.Replace(vbCrLf, "")
+        a_email = a_email.Replace(Environment.NewLine, "")
 
         If File.Exists(TxtCallSign.Text + "_eQSL_key.txt") = False Then
             Dim sw As New StreamWriter(TxtCallSign.Text + "_eQSL_key.txt")
             sw.Close()
         End If
         key_eqsl = File.ReadAllText(TxtCallSign.Text + "_eQSL_key.txt")
-        key_eqsl = key_eqsl.Replace(vbCrLf, "")
+        key_eqsl = key_eqsl.Replace(Environment.NewLine, "")
 
         If File.Exists(TxtCallSign.Text + "_lotw_key.txt") = False Then
             Dim sw As New StreamWriter(TxtCallSign.Text + "_lotw_key.txt")
             sw.Close()
         End If
         key_lotw = File.ReadAllText(TxtCallSign.Text + "_lotw_key.txt")
-        key_lotw = key_lotw.Replace(vbCrLf, "")
+        key_lotw = key_lotw.Replace(Environment.NewLine, "")
 
         If File.Exists(TxtCallSign.Text + "_lotw_loc.txt") = False Then
             Dim sw As New StreamWriter(TxtCallSign.Text + "_lotw_loc.txt")
             sw.Close()
         End If
         lotw_loc = File.ReadAllText(TxtCallSign.Text + "_lotw_loc.txt")
-        lotw_loc = lotw_loc.Replace(vbCrLf, "")
+        lotw_loc = lotw_loc.Replace(Environment.NewLine, "")
 
         If File.Exists(TxtCallSign.Text + "_qrz_API.txt") = False Then
             Dim sw As New StreamWriter(TxtCallSign.Text + "_qrz_API.txt")
             sw.Close()
         End If
         qrz_api = File.ReadAllText(TxtCallSign.Text + "_qrz_API.txt")
-        qrz_api = qrz_api.Replace(vbCrLf, "")
+        qrz_api = qrz_api.Replace(Environment.NewLine, "")
 
         TxtHRDLogKey.Text = key_hrdlog
         TxtClubLogKey.Text = key_clublog
@@ -547,6 +548,7 @@ Partial Public Class FormConnect
         responseStream = response.GetResponseStream
         Dim reader As New StreamReader(responseStream)
         Dim responseFromServer As String = reader.ReadToEnd
+        response.Close()
         Return True
     End Function
 

@@ -47,6 +47,7 @@ Partial Public Class FormConnect
             Dim dataStream As Stream = Response.GetResponseStream()
             Dim ReadStream As New StreamReader(dataStream)
             Dim sResult As String = ReadStream.ReadToEnd
+            Response.Close()
         End If
     End Function
     Public Function Upload_eQSL(QSOAdif As String)
@@ -68,7 +69,7 @@ Partial Public Class FormConnect
 
                 Exit Function
             End Try
-            Dim writer As New StreamWriter(req.GetRequestStream)
+            Dim writer As StreamWriter
             Try
                 writer = New StreamWriter(req.GetRequestStream)
                 writer.Write(data)
@@ -85,6 +86,7 @@ Partial Public Class FormConnect
             Dim stream As Stream = resp.GetResponseStream()
             Dim reader As New StreamReader(stream)
             Dim result As String = reader.ReadToEnd
+            resp.Close()
         End If
     End Function
 
@@ -136,7 +138,7 @@ Partial Public Class FormConnect
     Public Function Upload_QRZ(QSOAdif As String)
         If internet Then
             load_key()
-            If key_qrz = "" Then Exit Function
+            If qrz_api = "" Then Exit Function
             Dim qrzapikey As String = "KEY=" & qrz_api & "&ACTION=INSERT&ADIF=" & QSOAdif & Chr(13) & Chr(10)
             Dim request As WebRequest = Net.WebRequest.Create("https://logbook.qrz.com/api")
             request.Timeout = 5000
@@ -156,6 +158,7 @@ Partial Public Class FormConnect
             Dim stream As Stream = resp.GetResponseStream()
             Dim reader As New StreamReader(stream)
             Dim result As String = reader.ReadToEnd
+            resp.Close()
         End If
 
     End Function
@@ -175,13 +178,13 @@ Partial Public Class FormConnect
         fs = New StreamWriter(TxtCallSign.Text & "_eQSL_key.txt")
         fs.WriteLine(TxteQSLKey.Text)
         fs.Close()
-        fs = New StreamWriter(TxtCallSign.Text & "_LoTW_key.txt")
+        fs = New StreamWriter(TxtCallSign.Text & "_lotw_key.txt")
         fs.WriteLine(TxtLoTWKey.Text)
         fs.Close()
-        fs = New StreamWriter(TxtCallSign.Text & "_LoTW_Loc.txt")
+        fs = New StreamWriter(TxtCallSign.Text & "_lotw_loc.txt")
         fs.WriteLine(TxtLoTWLoc.Text)
         fs.Close()
-        fs = New StreamWriter(TxtCallSign.Text & "_Qrz_API.txt")
+        fs = New StreamWriter(TxtCallSign.Text & "_qrz_API.txt")
         fs.WriteLine(TxtQrzAPI.Text)
         fs.Close()
 
@@ -248,7 +251,7 @@ Partial Public Class FormConnect
                 Me.Width = 893
                 Me.Height = 788
             Case Keys.Control Or Keys.F2
-
+                Rig_Config.ShowDialog()
             Case Keys.Escape
                 Me.Width = 290
                 Me.Height = 265
@@ -565,6 +568,7 @@ Partial Public Class FormConnect
         Try
             Dim reader As New StreamReader(stream)
             Dim result As String = reader.ReadToEnd
+            resp.Close()
         Catch exc As Exception
         End Try
 
