@@ -21,14 +21,19 @@ Public Module TheApp
     Public Sub Start()
         If Main IsNot Nothing Then Exit Sub
         For Each old In Directory.GetFiles(".", "*.txt").Where(Function(f) Not f.EndsWith("Rig_List.txt")).
-            Concat({"QSO_Error_log.sqlite"})
+            Concat({"QSO_Error_log.sqlite", "SelnoRioSetup.zip"})
             File.Delete(old)
         Next
+        If Directory.Exists("New") Then Directory.Delete("New", True)
         Dim ui As New Thread(Sub()
                                  Dim closer As New Windows.Forms.Timer With {.Interval = 100}
                                  AddHandler closer.Tick, AddressOf AnswerDialogs
                                  closer.Start()
+                                 Application.SetUnhandledExceptionMode(UnhandledExceptionMode.CatchException)
+                                 AddHandler Application.ThreadException, Sub(s, e) Console.Error.WriteLine("UI thread: " & e.Exception.ToString)
                                  Main = New FormConnect
+                                 ' The program runs from its own folder, as the README starts it.
+                                 Main.directory = Environment.CurrentDirectory
                                  AddHandler Main.Shown, Sub() ready.Set()
                                  Application.Run(Main)
                              End Sub)
@@ -49,12 +54,15 @@ Public Module TheApp
                 Continue For
             End If
             If Not f.Modal Then Continue For
-            Dim texts = AllControls(f).Select(Function(c) c.Text).Where(Function(t) t <> "")
+            ' A message box draws its text itself; the field holding it is read for the record.
+            Dim boxText = f.GetType.GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
+            Dim texts = AllControls(f).Select(Function(c) c.Text).Concat({If(boxText?.GetValue(f), "")}).Where(Function(t) t <> "")
             SyncLock Dialogs
                 Dialogs.Add(String.Join(" ", texts))
             End SyncLock
             Dim button = AllControls(f).OfType(Of Button).FirstOrDefault(Function(b) b.Text.Replace("&", "") = Answer)
-            If button IsNot Nothing Then button.PerformClick() Else f.Close()
+            If button IsNot Nothing Then button.PerformClick()
+            If f.DialogResult = DialogResult.None Then f.Close()
         Next
     End Sub
 
@@ -73,11 +81,64 @@ Public Module TheApp
         Return CType(Main.Invoke(f), T)
     End Function
 
-    Public Sub SendUdp(packet As String)
+    ''' <summary>
+    ''' Calls a protected member of a control (a mouse or key event, as the user raises it).
+    ''' </summary>
+    Public Function Raise(target As Object, name As String, ParamArray args As Object()) As Object
+        Dim method = target.GetType.GetMethods(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).
+            First(Function(m) m.Name = name AndAlso m.GetParameters.Length = args.Length)
+        Return Ui(Function() method.Invoke(target, args))
+    End Function
+
+    Public Function PressKeys(keys As Keys) As Object
+        Return Raise(Main, "ProcessCmdKey", New Message, keys)
+    End Function
+
+    ''' <summary>
+    ''' A second FormConnect, started as the program starts one (Load runs in Show).
+    ''' </summary>
+    Public Function SecondForm(Optional prepare As Action(Of FormConnect) = Nothing) As FormConnect
+        Return Ui(Function()
+                      Dim f As New FormConnect
+                      f.txtSocket.Text = "12061"
+                      f.directory = Environment.CurrentDirectory
+                      If prepare IsNot Nothing Then prepare(f)
+                      f.Show()
+                      Return f
+                  End Function)
+    End Function
+
+    ''' <summary>
+    ''' A file of the stand-ins' run folder (stubs/run), such as smtp.log or www/files/SelnoRio.txt.
+    ''' </summary>
+    Public Function StubFile(name As String) As String
+        Dim folder = If(Environment.GetEnvironmentVariable("STUB_LOGS"), "")
+        If name.StartsWith("www") OrElse folder = "" Then folder = Environment.GetEnvironmentVariable("STUB_WORK")
+        Return Path.Combine(folder, name)
+    End Function
+
+    Public Function Post(url As String) As String
+        Using client As New WebClient
+            Return client.UploadString(url, "")
+        End Using
+    End Function
+
+    Public Function Spots(eventCode As String) As JArray
+        Return JArray.Parse(GetText("http://api.spotserver.example:3000/spot/list?event_code=" & eventCode))
+    End Function
+
+    ''' <summary>
+    ''' Sends a datagram to the program's listener and, unless told not to, waits until the
+    ''' listener has handled it and listens again.
+    ''' </summary>
+    Public Sub SendUdp(packet As String, Optional handled As Boolean = True)
+        Ui(Sub() Main.LblReceive.Text = "")
         Using udp As New UdpClient
             Dim bytes = Text.Encoding.ASCII.GetBytes(packet)
             udp.Send(bytes, bytes.Length, "127.0.0.1", 12060)
         End Using
+        If handled Then Assert.True(WaitFor(Function() If(Ui(Function() Main.LblReceive.Text) = "Thread reinitialized", "done", Nothing)) IsNot Nothing,
+                                    "not handled; dialogs: " & String.Join(" | ", Dialogs) & "; open: " & String.Join(", ", Application.OpenForms.Cast(Of Form).Select(Function(f) f.Name & "/" & f.Visible)))
     End Sub
 
     ''' <summary>
@@ -123,5 +184,14 @@ Public Module TheApp
                                                   Dim v = f.Substring(f.IndexOf(" "c) + 1)
                                                   Return "<" & f.Substring(0, f.IndexOf(" "c)) & ":" & v.Length & ">" & v
                                               End Function)) & " <eor>"
+    End Function
+
+    ''' <summary>
+    ''' An N1MM contact packet; fields are "tag value" and go between the app tag and the ID.
+    ''' </summary>
+    Public Function N1mm(kind As String, id As String, ParamArray fields As String()) As String
+        Return "<?xml version=""1.0"" encoding=""utf-8""?>" & vbLf & "<" & kind & ">" & vbLf & "<app>N1MM</app>" & vbLf &
+            String.Join(vbLf, fields.Select(Function(f) "<" & f.Substring(0, f.IndexOf(" "c)) & ">" & f.Substring(f.IndexOf(" "c) + 1) & "</" & f.Substring(0, f.IndexOf(" "c)) & ">")) &
+            vbLf & "<ID>" & id & "</ID>" & vbLf & "</" & kind & ">"
     End Function
 End Module
