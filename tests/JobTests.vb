@@ -170,7 +170,7 @@ Public Class JobTests
            End Sub)
         Assert.True(Main.IsConnected)
         Assert.EndsWith(":7373", Main.ConnectedTo)
-        Assert.NotNull(Main.GetPipeHandle)
+        Assert.NotNull(WaitFor(Function() Main.GetPipeHandle))
         Dim prompt = Task.Run(Function() Main.WaitFor("de STANDIN", 5000))
         Thread.Sleep(200)
         Main.WriteSpot("help" & vbCrLf)
@@ -188,9 +188,11 @@ Public Class JobTests
                Main.TxtDX.Text = "YB1ACT"
                Main.TxtFreq.Text = "7074"
                Main.CboMode.Text = "FT8"
+               Main.BtnLogin.PerformClick()
                Main.BtnDXCluster.PerformClick()
                Main.search_spot_id()
            End Sub)
+        Assert.StartsWith("DX 7074 YB1ACT Activator Event 2026-FT8", Ui(Function() Main.RtbMySpot.Text))
         Dim mine = Spots("ACT26").FirstOrDefault(Function(s) s.Value(Of String)("station_callsign") = "YB1ACT" AndAlso s.Value(Of String)("band") = "40M")
         Assert.Equal({"YB0ACT", "FT8", mine.Value(Of String)("spot_id")}, {mine.Value(Of String)("operator"), mine.Value(Of String)("mode"), spot_id_active})
 
@@ -203,6 +205,7 @@ Public Class JobTests
         Assert.Contains(Dialogs, Function(d) d.Contains("YB2ACT FT8 40M is already on air, [op :  YB9OTH]"))
         Assert.Equal("YB1ACT", Ui(Function() Main.TxtDX.Text))
         Assert.DoesNotContain(Spots("ACT26"), Function(s) s.Value(Of String)("station_callsign") = "YB2ACT" AndAlso s.Value(Of String)("operator") = "YB0ACT")
+        Main.Disconnect()
     End Sub
 
     <Fact>
@@ -287,7 +290,6 @@ Public Class JobTests
         Answer = "Yes"
         Try
             Dim second = SecondForm()
-            Raise(second.BtnStop, "OnClick", EventArgs.Empty)
             Ui(Sub() second.Dispose())
         Finally
             Answer = "OK"

@@ -100,7 +100,8 @@ Public Module TheApp
     Public Function SecondForm(Optional prepare As Action(Of FormConnect) = Nothing) As FormConnect
         Return Ui(Function()
                       Dim f As New FormConnect
-                      f.txtSocket.Text = "12061"
+                      ' No second listener: a port that is not a number leaves BtnStart's listener unstarted.
+                      f.txtSocket.Text = "none"
                       f.directory = Environment.CurrentDirectory
                       If prepare IsNot Nothing Then prepare(f)
                       f.Show()
