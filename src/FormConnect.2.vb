@@ -20,10 +20,11 @@ Partial Public Class FormConnect
 
         pcip_ = GetExternalIP().ToString()
 
-        ' Closing is requested from inside Load, so the rest of Load still runs.
+        ' Closing is requested from inside Load, and the rest of Load is skipped.
         If server_off = True Then
             MsgBox("server tidak aktif" & vbCrLf & "Server not active")
             Me.Close()
+            Exit Sub
         End If
 
         LblPCIP.Text = pcip_
@@ -207,38 +208,43 @@ Partial Public Class FormConnect
 
     ''' <summary>
     ''' Each call waits for one datagram and then starts a fresh thread for the next, so there is
-    ''' one thread per datagram. An exception also restarts listening.
+    ''' one thread per datagram. The datagram is handled on the UI thread. An exception also
+    ''' restarts listening, unless Stop or closing aborted the thread or closed the socket.
     ''' </summary>
     Public Sub ReceiveMessages()
 
         Try
             Dim receiveBytes As [Byte]() = receivingUdpClient.Receive(RemoteIpEndPoint)
-            txtIP.Text = RemoteIpEndPoint.Address.ToString
-            Dim bdata As BitArray = New BitArray(receiveBytes)
-            LblReceive.Text = bdata.ToString
+            Invoke(Sub()
+                txtIP.Text = RemoteIpEndPoint.Address.ToString
+                Dim bdata As BitArray = New BitArray(receiveBytes)
+                LblReceive.Text = bdata.ToString
 
-            real_data = ""
+                real_data = ""
 
-            Dim asciiStr As String = Encoding.Unicode.GetString(receiveBytes)
-            ' The bytes are read as ASCII, and a closing double quote and a line break are always
-            ' appended.
-            real_data &= New String(Encoding.ASCII.GetChars(receiveBytes)) & Chr(34)
-            real_data &= vbCrLf
-            TxtInput.Text = real_data
-            data_in = IIf(real_data <> "", True, False)
+                Dim asciiStr As String = Encoding.Unicode.GetString(receiveBytes)
+                ' The bytes are read as ASCII, and a closing double quote and a line break are always
+                ' appended.
+                real_data &= New String(Encoding.ASCII.GetChars(receiveBytes)) & Chr(34)
+                real_data &= vbCrLf
+                TxtInput.Text = real_data
+                data_in = IIf(real_data <> "", True, False)
 
-            PctInternet.Image = Image.FromFile("hijau_.jpg")
+                PctInternet.Image = Image.FromFile("hijau_.jpg")
 
-            check_internet()
+                check_internet()
 
-            pilih_data()
-            check_UnsentQSO()
-            check_UnsentLogs()
+                pilih_data()
+                check_UnsentQSO()
+                check_UnsentLogs()
 
-            NewInitialize()
+                NewInitialize()
+            End Sub)
 
+        Catch ex As Threading.ThreadAbortException
+        Catch ex As ObjectDisposedException
         Catch ex As Exception
-            NewInitialize()
+            Invoke(New Action(AddressOf NewInitialize))
         End Try
 
     End Sub

@@ -34,7 +34,7 @@ Partial Public Class FormConnect
                 request.Timeout = 5000
                 request.Method = "POST"
                 request.ContentType = "application/x-www-form-urlencoded"
-                request.ContentLength = Send_string.Length
+                request.ContentLength = System.Text.Encoding.UTF8.GetByteCount(Send_string)
                 PctInternet.Image = Image.FromFile("hijau_.jpg")
                 PctInternet.Image = Image.FromFile("hijau_.jpg")
                 TxtUnsentQSO.Text = "Level0 Request"
@@ -141,12 +141,14 @@ Partial Public Class FormConnect
         Dim responseStream As Stream = response.GetResponseStream
         Dim reader As New StreamReader(responseStream)
         Dim ReadString As String = reader.ReadToEnd
+        response.Close()
         Dim aktif_string As String = Strings.Left(ReadString, 1)
 
         If aktif_string = "0" Then
             FormMessage.LblMessage.Text = "Sistem sedang tidak diaktifkan" + vbCrLf + "Out of service"
             FormMessage.ShowDialog()
             Me.Close()
+            Exit Sub
         End If
 
         Dim basePortalURL = "https://connect.example/files"
@@ -162,6 +164,7 @@ Partial Public Class FormConnect
         Dim responseStream_version As Stream = response_version.GetResponseStream
         Dim reader_version As New StreamReader(responseStream_version)
         Dim ReadString_version As String = reader_version.ReadToEnd
+        response_version.Close()
         Dim version_string As String = Strings.Left(ReadString_version, 12)
         If version_string > LblBuild.Text Then
             dialog_instalasi = MessageBox.Show("Tersedia aplikasi SelnoRio versi terbaru." + vbCrLf + "New version of SelnoRio is available" + "." + "Download dari https://connect-dl.example/files/SelnoRioSetup.zip", "PERHATIAN !!!", MessageBoxButtons.YesNo)
@@ -256,6 +259,7 @@ Partial Public Class FormConnect
             End If
             ZipFile.ExtractToDirectory(zipPath, extractPath)
         Catch ex As Exception
+            MsgBox(ex.ToString)
         End Try
     End Sub
 
@@ -418,7 +422,7 @@ Partial Public Class FormConnect
 
         Dim a_date As Date
         a_date = FormEvent.DTP_Stop.Value
-        Dim dateDifference As String = a_date.Subtract(Now.ToUniversalTime).ToString
+        Dim dateDifference As String = a_date.Subtract(Now.ToUniversalTime).Days.ToString
         If Int(Val(dateDifference)) > 0 Then
             LblEnd.Text = Int(Val(dateDifference)).ToString + " Days to end" + vbCrLf + a_date.Subtract(Now.ToUniversalTime).ToString("hh\:mm\:ss")
         Else
@@ -436,7 +440,7 @@ Partial Public Class FormConnect
                         Exit Sub
                     End Using
                 Catch ex As Exception
-
+                    Throw
                 End Try
             End Using
         Catch
@@ -518,7 +522,7 @@ Partial Public Class FormConnect
             Return True
         End If
         Dim key_hrd As String = key_hrdlog
-        Dim BuildStr As String = "Callsign=" + TxtCallSign.Text + "&Code=" + key_hrd + "&App=" + app_version + "&ADIFData=" + QSOAdif
+        Dim BuildStr As String = "Callsign=" + TxtCallSign.Text + "&Code=" + key_hrd + "&App=" + app_version + "&ADIFData=" + Web.HttpUtility.UrlEncode(QSOAdif)
 
         Dim request As WebRequest
         Try

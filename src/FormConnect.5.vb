@@ -19,7 +19,7 @@ Partial Public Class FormConnect
             load_key()
             If key_clublog = "" Then Exit Function
             Dim clublog_api = "YOUR_CLUBLOG_API_KEY"
-            Dim url As String = "callsign=" & TxtCallSign.Text & "&email=" & a_email & "&api=" & clublog_api & "&password=" & key_clublog & "&adif=" & QSOAdif
+            Dim url As String = "callsign=" & TxtCallSign.Text & "&email=" & a_email & "&api=" & clublog_api & "&password=" & key_clublog & "&adif=" & HttpUtility.UrlEncode(QSOAdif)
             Dim Request As WebRequest
             Try
                 Request = Net.WebRequest.Create("https://clublog.org/realtime.php")
@@ -56,8 +56,8 @@ Partial Public Class FormConnect
             load_key()
             If key_eqsl = "" Then Exit Function
             Dim data As String = "ADIFData=MyLogApps <ADIF_VER:5>3.1.3 <PROGRAMID:9>MyLogApps "
-            data &= "<EQSL_USER:" & TxtCallSign.Text.Length & ">" & TxtCallSign.Text & "<EQSL_PSWD: " & key_eqsl.Length & ">" & key_eqsl & "<EOH> "
-            data &= QSOAdif
+            data &= "<EQSL_USER:" & TxtCallSign.Text.Length & ">" & TxtCallSign.Text & "<EQSL_PSWD:" & key_eqsl.Length & ">" & key_eqsl & "<EOH> "
+            data &= HttpUtility.UrlEncode(QSOAdif)
             Dim req As WebRequest
             Try
                 req = Net.WebRequest.Create("https://www.eQSL.cc/qslcard/importADIF.cfm?")
@@ -139,7 +139,7 @@ Partial Public Class FormConnect
         If internet Then
             load_key()
             If qrz_api = "" Then Exit Function
-            Dim qrzapikey As String = "KEY=" & qrz_api & "&ACTION=INSERT&ADIF=" & QSOAdif & Chr(13) & Chr(10)
+            Dim qrzapikey As String = "KEY=" & qrz_api & "&ACTION=INSERT&ADIF=" & HttpUtility.UrlEncode(QSOAdif) & Chr(13) & Chr(10)
             Dim request As WebRequest = Net.WebRequest.Create("https://logbook.qrz.com/api")
             request.Timeout = 5000
             request.Method = "POST"
@@ -238,6 +238,7 @@ Partial Public Class FormConnect
         Dim dataStream As Stream = Response.GetResponseStream()
         Dim reader As New StreamReader(dataStream)
         Dim responseFromServer As String = reader.ReadToEnd()
+        Response.Close()
         pcip_ = responseFromServer.Substring(18, responseFromServer.Length - 18)
         Dim strHostName_ = System.Net.Dns.GetHostName()
         LblLocalIP.Text = Dns.GetHostEntry(strHostName_).AddressList(0).ToString()
@@ -316,6 +317,7 @@ Partial Public Class FormConnect
         If CboMode.Text = "" Then
             MsgBox("Mode harus diisi")
             CboMode.Focus()
+            Exit Sub
         End If
 
         Connect_to_node()
@@ -501,10 +503,10 @@ Partial Public Class FormConnect
         Try
             WriteSpotLine(Spot_string_dx)
             RtbMySpot.Text = Spot_string_dx & " " & Now.ToUniversalTime.ToString("dd--MM-yyyy HH:mm") & "-" & vbNewLine & RtbMySpot.Text
+            Spot_on = True
         Catch ex As Exception
             Spot_on = False
         End Try
-        Spot_on = True
         LblSpot.Text = Spot_on
     End Sub
 
@@ -533,7 +535,7 @@ Partial Public Class FormConnect
             request.Timeout = 5000
             request.Method = "POST"
             request.ContentType = "application/x-www-form-urlencoded"
-            request.ContentLength = Send_string.Length
+            request.ContentLength = System.Text.Encoding.UTF8.GetByteCount(Send_string)
         Catch exc As Exception
             Upload_OnAir = False
             Exit Function

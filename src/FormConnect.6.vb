@@ -195,6 +195,8 @@ Partial Public Class FormConnect
             End If
         Catch e As SocketException
             MsgBox("SocketException Write: " & e.ToString())
+        Catch e As IOException
+            MsgBox("IO Error Write: " & e.ToString())
         End Try
     End Sub
     ''' <summary>
@@ -241,8 +243,8 @@ Partial Public Class FormConnect
             ' that client handle.
             OutputPipe = New AnonymousPipeServerStream(PipeDirection.Out)
             ReadStart = New String(CType("", Char()))
-            ' The loop ends when Disconnect clears DoReader; the pipe is closed only on that
-            ' normal exit.
+            ' The loop ends when Disconnect clears DoReader; the pipe is closed on that normal
+            ' exit and after a read error too.
             While DoReader
                 If Not (IsNothing(NetWorkProtocolClient)) Then
                     If ServerStream.DataAvailable Then
@@ -255,7 +257,7 @@ Partial Public Class FormConnect
 
                             ' ReadStart carries text from earlier reads while a WaitFor string is
                             ' pending, so a match split across two reads is still found.
-                            Dim AppendTo As String = New String(ReadStart + New String(System.Text.Encoding.ASCII.GetChars(data)))
+                            Dim AppendTo As String = New String(ReadStart + New String(System.Text.Encoding.ASCII.GetChars(data, 0, length)))
 
                             If OutputPipe.IsConnected Then
                                 OutputPipe.Write(data, 0, length)
@@ -275,7 +277,7 @@ Partial Public Class FormConnect
                                 ReadStart = New String(CType("", Char()))
                             End If
                             ' ReadString keeps only the latest chunk, not the whole session.
-                            ReadString = New String(System.Text.Encoding.ASCII.GetChars(data))
+                            ReadString = New String(System.Text.Encoding.ASCII.GetChars(data, 0, length))
                         End If
                     Else
                         ' With nothing to read the loop sleeps one second, so output reaches the
@@ -290,6 +292,8 @@ Partial Public Class FormConnect
             MsgBox("IO Error: " & e.ToString())
         Catch e As SocketException
             MsgBox("SocketException Reader: " & e.ToString())
+        Finally
+            If OutputPipe IsNot Nothing Then OutputPipe.Dispose()
         End Try
     End Sub
     '/* Negotiate
@@ -371,6 +375,10 @@ Partial Public Class FormConnect
                             ip += 3
                             Exit Select
 
+                        Case Else          '/* any other command, such as NOP, is dropped */
+                            ip += 2
+                            Exit Select
+
                     End Select
                 Catch e As IndexOutOfRangeException
                     '/* hit the end of the buffer looking for a command */
@@ -425,6 +433,7 @@ Partial Public Class FormConnect
         Catch ex As Exception
 
         End Try
+        SqliteCon.Close()
         SqliteCon = New SQLiteConnection("Data Source=QSO_Error_log.sqlite ;Version=3;")
         ' Each CREATE TABLE has its own Try, so an error from a table that already exists is
         ' swallowed and the next one is still attempted.
@@ -442,6 +451,7 @@ Partial Public Class FormConnect
 
         End Try
 
+        SqliteCon.Close()
         SqliteCon = New SQLiteConnection("Data Source=QSO_Error_log.sqlite ;Version=3;")
         myUpdate = "CREATE TABLE `UnsentLogs` "
         myUpdate = myUpdate + "(`data_UnsentLogs`       TEXT, "
@@ -456,6 +466,7 @@ Partial Public Class FormConnect
         Catch ex As Exception
 
         End Try
+        SqliteCon.Close()
         SqliteCon = New SQLiteConnection("Data Source=QSO_Error_log.sqlite ;Version=3;")
         myUpdate = "CREATE TABLE `Forbidden` "
         myUpdate = myUpdate + "(`data_forbidden`       TEXT, "
@@ -470,6 +481,7 @@ Partial Public Class FormConnect
         Catch ex As Exception
 
         End Try
+        SqliteCon.Close()
         SqliteCon = New SQLiteConnection("Data Source=QSO_Error_log.sqlite ;Version=3;")
         myUpdate = "CREATE TABLE `Error_msg` "
         myUpdate = myUpdate + "(`data_error`       TEXT, "
@@ -484,6 +496,7 @@ Partial Public Class FormConnect
         Catch ex As Exception
 
         End Try
+        SqliteCon.Close()
         SqliteCon = New SQLiteConnection("Data Source=QSO_Error_log.sqlite ;Version=3;")
         ' Backticks in the call are doubled so the call cannot end the quoted table name.
         myUpdate = "CREATE TABLE `CALL_" + TxtMyCall.Text.Replace("`", "``") + "` "
@@ -542,6 +555,7 @@ Partial Public Class FormConnect
         Catch ex As Exception
 
         End Try
+        SqliteCon.Close()
         SqliteCon = New SQLiteConnection("Data Source=QSO_Error_log.sqlite ;Version=3;")
         ' The table is named from TxtDX, the activator call, where CreateSqlite uses TxtMyCall.
         myUpdate = "CREATE TABLE `CALL_" + TxtDX.Text.Replace("`", "``") + "` "

@@ -113,7 +113,8 @@ Module StubServer
         Dim status = "200 OK", type = "text/plain", content As Byte()
         Dim text As String = Nothing
         Try
-            text = Route(host, path, query, Fields(body), body, CType(c.Client.RemoteEndPoint, IPEndPoint).Address.ToString, status, type)
+            ' A form body is read as the services read it: "+" stands for a space.
+            text = Route(host, path, query, Fields(body.Replace("+"c, " "c)), body, CType(c.Client.RemoteEndPoint, IPEndPoint).Address.ToString, status, type)
             content = If(text Is Nothing, ReadFile(path, status), Encoding.UTF8.GetBytes(text))
         Catch ex As Exception
             status = "500 Internal Server Error"
@@ -127,8 +128,8 @@ Module StubServer
     End Sub
 
     ''' <summary>
-    ''' Splits "a=1&amp;b=2" into fields. Values are unescaped from %XX only, so a "+" in an ADIF
-    ''' report stays a "+".
+    ''' Splits "a=1&amp;b=2" into fields. Values are unescaped from %XX only, so a "+" in a query
+    ''' string stays a "+".
     ''' </summary>
     Private Function Fields(text As String) As Dictionary(Of String, String)
         Dim result As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)

@@ -28,6 +28,12 @@ Public Class JobTests
         Assert.True(Ui(Function() Main.BtnStop.Enabled AndAlso Not Main.BtnStart.Enabled))
         Assert.Contains("CALL_YB0ACT", Rows("SELECT name FROM sqlite_master WHERE type = 'table'"))
         Assert.True(Ui(Function() Application.OpenForms.OfType(Of FormLogo).Any(Function(f) f.Visible)))
+
+        ' With the server not active the window closes, and nothing of Load runs after that.
+        Dialogs.Clear()
+        Dim off = SecondForm(Sub(f) f.server_off = True)
+        Assert.Contains(Dialogs, Function(d) d.Contains("Server not active"))
+        Assert.False(Ui(Function() off.TimerRunning.Enabled OrElse off.TimerInternet.Enabled))
     End Sub
 
     <Fact>
@@ -51,7 +57,13 @@ Public Class JobTests
 
     <Fact>
     Public Sub JtdxRecordGoesToLogServerSpotServerAndLocalLog()
-        SendUdp(Contact("JA1JT", "021500"))
+        ' Controls are touched on the UI thread only, as .NET checks under a debugger.
+        Control.CheckForIllegalCrossThreadCalls = True
+        Try
+            SendUdp(Contact("JA1JT", "021500"))
+        Finally
+            Control.CheckForIllegalCrossThreadCalls = False
+        End Try
         Dim record = Logged("JA1JT")
         Assert.NotNull(record)
         Assert.Equal("tok-act26", record.Value(Of String)("token"))
@@ -88,6 +100,11 @@ Public Class JobTests
         Assert.NotNull(Logged("JA4UN"))
         Assert.DoesNotContain(kirim & " <contactinfo>", Rows("SELECT * FROM UnsentQSO"))
 
+        ' A computer name beyond ASCII takes more bytes than characters.
+        Ui(Sub() Main.Upload_Server_melmefen("call=JA4NA&event_code=ACT26&token=tok-act26&id=na-1&netbiosname=PC-MÜLLER"))
+        Assert.NotNull(Logged("JA4NA"))
+        Assert.Contains(File.ReadAllLines(StubFile("server.log")), Function(l) l.Contains("body=[call=JA4NA&") AndAlso l.Contains("netbiosname=PC-MÜLLER]"))
+
         Main.fill_UnsentQSO_log("call=JA4CL", 0)
         Ui(Sub() Main.BtnClearUnsent.PerformClick())
         Assert.Empty(Rows("SELECT * FROM UnsentQSO"))
@@ -109,9 +126,10 @@ Public Class JobTests
            End Sub)
         Try
             File.Delete("LoTW_result.txt")
-            SendUdp(Contact("JA5UP", "051500"))
+            SendUdp(Contact("JA5UP", "051500").Replace("-10", "+05"))
             For Each host In {"robot.hrdlog.net", "clublog.org", "www.eqsl.cc", "logbook.qrz.com"}
                 Assert.NotNull(WaitFor(Function() If(GetText("http://" & host & "/uploads").Contains("<CALL:5>JA5UP "), host, Nothing)))
+                Assert.Contains("<RST_SENT:3>+05 ", GetText("http://" & host & "/uploads"))
             Next
             Assert.Contains("TQSL", WaitFor(Function() If(File.Exists("LoTW_result.txt"), File.ReadAllText("LoTW_result.txt"), Nothing)))
         Finally
@@ -249,6 +267,28 @@ Public Class JobTests
         Assert.Equal("Activator Event 2026", Ui(Function() Main.Text))
         Assert.True(Ui(Function() Main.check_internet()))
         Assert.NotNull(Ui(Function() Main.PctInternet.Image))
+
+        Dim eventEnd = Ui(Function() Global.SelnoRio.My.MyProject.Forms.FormEvent.DTP_Stop.Value)
+        Ui(Sub() Global.SelnoRio.My.MyProject.Forms.FormEvent.DTP_Stop.Value = Date.UtcNow.AddHours(5))
+        Try
+            Assert.NotNull(WaitFor(Function() If(Ui(Function() Main.LblEnd.Text).StartsWith("04:"), "hours", Nothing)))
+            Assert.DoesNotContain("Days", Ui(Function() Main.LblEnd.Text))
+        Finally
+            Ui(Sub() Global.SelnoRio.My.MyProject.Forms.FormEvent.DTP_Stop.Value = eventEnd)
+        End Try
+
+        ' The internet check's host goes away (its name points where nothing listens), and back.
+        ServicePointManager.DnsRefreshTimeout = 0 ' names are looked up afresh
+        Dim hosts = Path.Combine(Environment.GetEnvironmentVariable("STUB_WORK"), "hosts")
+        Dim known = File.ReadAllText(hosts)
+        Dim red = Function() If(Ui(Function() CType(Main.PctInternet.Image, Bitmap).GetPixel(5, 5).R > 128), "red", Nothing)
+        File.WriteAllText(hosts, known.Replace(" www.google.com", "") & "127.0.0.2 www.google.com" & vbLf)
+        Try
+            Assert.NotNull(WaitFor(red))
+        Finally
+            File.WriteAllText(hosts, known)
+        End Try
+        Assert.NotNull(WaitFor(Function() If(red() Is Nothing, "green", Nothing)))
     End Sub
 
     <Fact>
@@ -256,6 +296,10 @@ Public Class JobTests
         ' The Stop button is kept hidden in the window; its click is raised as a user's would be.
         Raise(Main.BtnStop, "OnClick", EventArgs.Empty)
         Assert.True(Ui(Function() Main.BtnStart.Enabled AndAlso Not Main.txtSocket.ReadOnly))
+        ' The stopped listener starts no new threads.
+        Dim stopped = Main.ThreadReceive
+        Thread.Sleep(1000)
+        Assert.Same(stopped, Main.ThreadReceive)
         SendUdp(Contact("JA7ST", "071500"), handled:=False)
         Thread.Sleep(3000)
         Assert.DoesNotContain(LogServer("ACT26"), Function(r) r.Value(Of String)("call") = "JA7ST")

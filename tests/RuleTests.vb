@@ -151,9 +151,11 @@ Public Class RuleTests
         Dim node As New TcpListener(Net.IPAddress.Loopback, 7399)
         node.Start()
         Dim received As New List(Of Byte)
+        Dim seen As New ManualResetEvent(False)
         Dim server = Task.Run(Sub()
                                   Using c = node.AcceptTcpClient(), s = c.GetStream()
-                                      Dim options As Byte() = {255, 253, 24, 255, 254, 31, 255, 251, 1, 255, 251, 5, 65, 255, 255, 0, 66, 13, 10}
+                                      ' IAC NOP is a command without an option.
+                                      Dim options As Byte() = {255, 253, 24, 255, 254, 31, 255, 251, 1, 255, 251, 5, 255, 241, 65, 255, 255, 0, 66, 13, 10}
                                       s.Write(options, 0, options.Length)
                                       s.ReadTimeout = 5000
                                       Dim buffer(255) As Byte
@@ -162,6 +164,12 @@ Public Class RuleTests
                                           If n = 0 Then Exit While
                                           received.AddRange(buffer.Take(n))
                                       End While
+                                      ' The prompt comes in two reads.
+                                      seen.WaitOne(10000)
+                                      s.Write(Text.Encoding.ASCII.GetBytes("de STAN"), 0, 7)
+                                      Thread.Sleep(1500)
+                                      s.Write(Text.Encoding.ASCII.GetBytes("DIN >"), 0, 5)
+                                      Thread.Sleep(1500)
                                   End Using
                               End Sub)
         Try
@@ -173,11 +181,21 @@ Public Class RuleTests
                    Main.CboMode.Text = "SSB"
                    Main.BtnLogin.PerformClick()
                End Sub)
+            Dim prompt = Task.Run(Function() Main.WaitFor("de STANDIN", 10000))
+            Assert.NotNull(WaitFor(Function() If(Ui(Function() Main.RtbMessage.Text).StartsWith("A?B" & vbCrLf), "shown", Nothing)))
+            seen.Set()
+            Assert.True(prompt.Result)
             Assert.True(server.Wait(10000))
             Dim replies = Enumerable.Range(0, received.Count).Where(Function(i) received(i) = 255).
                 Select(Function(i) String.Join(",", received.Skip(i).Take(3))).ToArray
             Assert.Equal({"255,252,24", "255,252,31", "255,253,1", "255,254,5"}, replies)
-            Assert.NotNull(WaitFor(Function() If(Ui(Function() Main.RtbMessage.Text).StartsWith("A?B" & vbCrLf), "shown", Nothing)))
+
+            ' The node has hung up: writing tells so instead of failing the caller.
+            Dialogs.Clear()
+            Ui(Sub() Main.WriteSpot("bye" & vbCrLf))
+            Thread.Sleep(500)
+            Ui(Sub() Main.WriteSpot("bye" & vbCrLf))
+            Assert.Contains(Dialogs, Function(d) d.Contains("Write"))
         Finally
             Main.Disconnect()
             node.Stop()
