@@ -268,13 +268,14 @@ Public Class JobTests
         Assert.True(Ui(Function() Main.check_internet()))
         Assert.NotNull(Ui(Function() Main.PctInternet.Image))
 
-        Dim eventEnd = Ui(Function() Global.SelnoRio.My.MyProject.Forms.FormEvent.DTP_Stop.Value)
-        Ui(Sub() Global.SelnoRio.My.MyProject.Forms.FormEvent.DTP_Stop.Value = Date.UtcNow.AddHours(5))
+        Dim eventStop = Ui(Function() Global.SelnoRio.My.MyProject.Forms.FormEvent.DTP_Stop)
+        Dim eventEnd = Ui(Function() eventStop.Value)
+        Ui(Sub() eventStop.Value = Date.UtcNow.AddHours(5))
         Try
             Assert.NotNull(WaitFor(Function() If(Ui(Function() Main.LblEnd.Text).StartsWith("04:"), "hours", Nothing)))
             Assert.DoesNotContain("Days", Ui(Function() Main.LblEnd.Text))
         Finally
-            Ui(Sub() Global.SelnoRio.My.MyProject.Forms.FormEvent.DTP_Stop.Value = eventEnd)
+            Ui(Sub() eventStop.Value = eventEnd)
         End Try
 
         ' The internet check's host goes away (its name points where nothing listens), and back.
