@@ -121,15 +121,15 @@ Partial Public Class FormConnect
         Dim adapter As New SQLiteDataAdapter
         Dim cnString As String = "Data Source=QSO_Error_log.sqlite ;Version=3;"
         Dim cnn As New SQLiteConnection(cnString)
-        Dim dtbi As New DataSet
+        Dim data_set As New DataSet
         adapter.SelectCommand = New SQLite.SQLiteCommand(strSql, cnn)
         Dim sqlBuild As New SQLite.SQLiteCommandBuilder(adapter)
-        adapter.Fill(dtbi, "UnsentQSO")
-        Dim teus_ As DataTable
-        teus_ = dtbi.Tables("UnsentQSO")
+        adapter.Fill(data_set, "UnsentQSO")
+        Dim data_table As DataTable
+        data_table = data_set.Tables("UnsentQSO")
         Dim sts As String = ""
         ' The table is loaded only to count rows; DELETE runs only when at least one row exists.
-        If teus_.Rows.Count > 0 Then
+        If data_table.Rows.Count > 0 Then
             Dim teus As String = ExecNonQuery("DELETE FROM UnsentQSO")
         End If
     End Sub
@@ -595,7 +595,7 @@ Partial Public Class FormConnect
     ''' </summary>
     Private Sub write_UnsentQSO(UnsentQSO_data As String, status_UnsentQSO As Integer)
         Dim adapter As New SQLiteDataAdapter
-        Dim dtbi As New DataSet
+        Dim data_set As New DataSet
         Dim i = 0
         Dim cnn As New SQLiteConnection
         Try
@@ -613,24 +613,24 @@ Partial Public Class FormConnect
             Dim sqlBuild As New SQLiteCommandBuilder(adapter)
             ' Fill loads the whole table to get its schema. Update later opens the closed
             ' connection again for the insert.
-            adapter.Fill(dtbi, "QSO")
+            adapter.Fill(data_set, "QSO")
         Catch ex As SQLiteException
             MsgBox(ex.ToString)
         Finally
             cnn.Close()
         End Try
-        Dim tusr As DataTable
-        tusr = dtbi.Tables("QSO")
+        Dim data_table As DataTable
+        data_table = data_set.Tables("QSO")
         Dim baris As DataRow
-        baris = tusr.NewRow
+        baris = data_table.NewRow
         baris("data_UnsentQSO") = UnsentQSO_data
         Try
-            tusr.Rows.Add(baris)
+            data_table.Rows.Add(baris)
             ' data_UnsentQSO is the primary key, so a duplicate string raises SQLiteException and
             ' the row is dropped without a message.
-            adapter.Update(dtbi, "QSO")
+            adapter.Update(data_set, "QSO")
         Catch ex As SQLiteException
-            tusr.Rows.Clear()
+            data_table.Rows.Clear()
             Exit Try
         Finally
         End Try
@@ -643,7 +643,7 @@ Partial Public Class FormConnect
         End If
 
         Dim adapter As New SQLiteDataAdapter
-        Dim dtbi As New DataSet
+        Dim data_set As New DataSet
         Dim i = 0
         Dim cnn As New SQLiteConnection
         Try
@@ -659,7 +659,7 @@ Partial Public Class FormConnect
             Dim strSql As String = "SELECT *  FROM  UnsentLogs"
             adapter.SelectCommand = New SQLiteCommand(strSql, cnn)
             Dim sqlBuild As New SQLiteCommandBuilder(adapter)
-            adapter.Fill(dtbi, "QSO")
+            adapter.Fill(data_set, "QSO")
             ' The counter rises after the table loads and before the insert, so a rejected
             ' duplicate is still counted.
             UnsentQSO_record += 1
@@ -669,16 +669,16 @@ Partial Public Class FormConnect
         Finally
             cnn.Close()
         End Try
-        Dim tusr As DataTable
-        tusr = dtbi.Tables("QSO")
+        Dim data_table As DataTable
+        data_table = data_set.Tables("QSO")
         Dim baris As DataRow
-        baris = tusr.NewRow
+        baris = data_table.NewRow
         baris("data_UnsentLogs") = UnsentLogs_data
         Try
-            tusr.Rows.Add(baris)
-            adapter.Update(dtbi, "QSO")
+            data_table.Rows.Add(baris)
+            adapter.Update(data_set, "QSO")
         Catch ex As SQLiteException
-            tusr.Rows.Clear()
+            data_table.Rows.Clear()
             Exit Try
         Finally
         End Try

@@ -32,10 +32,10 @@ Partial Public Class FormConnect
         ' The build stamp is the exe's last write time as a 12-digit yyyyMMddHHmm string, and it
         ' is also written to SelnoRio.txt.
         LblBuild.Text = Format(File.GetLastWriteTime("SelnoRio.exe").ToString("yyyyMMddHHmm"), "")
-        Dim sw24 As StreamWriter
-        sw24 = New StreamWriter("SelnoRio.txt")
-        sw24.WriteLine(LblBuild.Text)
-        sw24.Close()
+        Dim build_writer As StreamWriter
+        build_writer = New StreamWriter("SelnoRio.txt")
+        build_writer.WriteLine(LblBuild.Text)
+        build_writer.Close()
 
         chk_version()
 

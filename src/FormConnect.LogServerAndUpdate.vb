@@ -206,13 +206,13 @@ Partial Public Class FormConnect
         For Each line As String In lines
             Dim tokens As String() = line.Split(New Char() {" "c}, 9, StringSplitOptions.RemoveEmptyEntries)
             Dim entryName As String = tokens(8)
-            Dim permisions As String = tokens(0)
+            Dim permissions As String = tokens(0)
 
             Dim localFilePath As String = IO.Path.Combine(localPath, entryName)
             Dim fileUrl As String = url + entryName
 
             If entryName = "SelnoRioSetup.zip" Then
-                If permisions(0) = "d"c Then
+                If permissions(0) = "d"c Then
                     If Not IO.Directory.Exists(localFilePath) Then
                         IO.Directory.CreateDirectory(localFilePath)
                     End If
@@ -270,9 +270,9 @@ Partial Public Class FormConnect
 
         Try
             For Each filePath As String In My.Computer.FileSystem.GetFiles(extractPath, FileIO.SearchOption.SearchAllSubDirectories, "*.*")
-                Dim drc = filePath.Replace(directory + "\", "")
+                Dim relative_path = filePath.Replace(directory + "\", "")
                 Try
-                    My.Computer.FileSystem.DeleteFile(drc)
+                    My.Computer.FileSystem.DeleteFile(relative_path)
                 Catch ex As Exception
                 End Try
             Next
@@ -420,13 +420,13 @@ Partial Public Class FormConnect
         RtbMessage.Text = ReadString
         Me.Text = login_nama(selected_combo)
 
-        Dim a_date As Date
-        a_date = FormEvent.DTP_Stop.Value
-        Dim dateDifference As String = a_date.Subtract(Now.ToUniversalTime).Days.ToString
+        Dim end_date As Date
+        end_date = FormEvent.DTP_Stop.Value
+        Dim dateDifference As String = end_date.Subtract(Now.ToUniversalTime).Days.ToString
         If Int(Val(dateDifference)) > 0 Then
-            LblEnd.Text = Int(Val(dateDifference)).ToString + " Days to end" + vbCrLf + a_date.Subtract(Now.ToUniversalTime).ToString("hh\:mm\:ss")
+            LblEnd.Text = Int(Val(dateDifference)).ToString + " Days to end" + vbCrLf + end_date.Subtract(Now.ToUniversalTime).ToString("hh\:mm\:ss")
         Else
-            LblEnd.Text = a_date.Subtract(Now.ToUniversalTime).ToString("hh\:mm\:ss") + " to end"
+            LblEnd.Text = end_date.Subtract(Now.ToUniversalTime).ToString("hh\:mm\:ss") + " to end"
         End If
     End Sub
 
@@ -450,7 +450,7 @@ Partial Public Class FormConnect
         End Try
     End Sub
 
-    Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles TimerUpload.Tick
+    Private Sub TimerUpload_Tick(sender As Object, e As EventArgs) Handles TimerUpload.Tick
 
     End Sub
 

@@ -19,21 +19,21 @@ Partial Public Class FormConnect
             load_key()
             If key_clublog = "" Then Exit Function
             Dim clublog_api = "YOUR_CLUBLOG_API_KEY"
-            Dim url As String = "callsign=" & TxtCallSign.Text & "&email=" & a_email & "&api=" & clublog_api & "&password=" & key_clublog & "&adif=" & HttpUtility.UrlEncode(QSOAdif)
+            Dim post_data As String = "callsign=" & TxtCallSign.Text & "&email=" & a_email & "&api=" & clublog_api & "&password=" & key_clublog & "&adif=" & HttpUtility.UrlEncode(QSOAdif)
             Dim Request As WebRequest
             Try
                 Request = Net.WebRequest.Create("https://clublog.org/realtime.php")
                 Request.Timeout = 10000
                 Request.Method = "POST"
                 Request.ContentType = "application/x-www-form-urlencoded"
-                Request.ContentLength = url.Length
+                Request.ContentLength = post_data.Length
             Catch exc As Exception
                 Exit Function
             End Try
             Dim oWriter As StreamWriter
             Try
                 oWriter = New StreamWriter(Request.GetRequestStream)
-                oWriter.Write(url)
+                oWriter.Write(post_data)
                 oWriter.Close()
             Catch exc As Exception
                 Exit Function
@@ -139,14 +139,14 @@ Partial Public Class FormConnect
         If internet Then
             load_key()
             If qrz_api = "" Then Exit Function
-            Dim qrzapikey As String = "KEY=" & qrz_api & "&ACTION=INSERT&ADIF=" & HttpUtility.UrlEncode(QSOAdif) & Chr(13) & Chr(10)
+            Dim post_data As String = "KEY=" & qrz_api & "&ACTION=INSERT&ADIF=" & HttpUtility.UrlEncode(QSOAdif) & Chr(13) & Chr(10)
             Dim request As WebRequest = Net.WebRequest.Create("https://logbook.qrz.com/api")
             request.Timeout = 5000
             request.Method = "POST"
             request.ContentType = "application/x-www-form-urlencoded"
-            request.ContentLength = qrzapikey.Length
+            request.ContentLength = post_data.Length
             Dim writer As New StreamWriter(request.GetRequestStream)
-            writer.Write(qrzapikey)
+            writer.Write(post_data)
             writer.Close()
 
             Dim resp As Net.HttpWebResponse
@@ -340,7 +340,7 @@ Partial Public Class FormConnect
         End Try
 
     End Sub
-    Private Sub BtnDX_Click(sender As Object, e As EventArgs) Handles BtnDXCluster.Click
+    Private Sub BtnDXCluster_Click(sender As Object, e As EventArgs) Handles BtnDXCluster.Click
         status_onair = False
         TxtMessage.Text = login_nama(selected_combo)
         If TxtMyCall.Text = "" Then
@@ -584,7 +584,7 @@ Partial Public Class FormConnect
 
     End Sub
 
-    Private Sub CboServer_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CboServerSPOT.SelectedIndexChanged
+    Private Sub CboServerSPOT_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CboServerSPOT.SelectedIndexChanged
         Dim pos As Integer = CboServerSPOT.Text.IndexOf(":")
         SPOTServerName = Strings.Left(CboServerSPOT.Text, pos)
         SPOTPortNumber = Strings.Right(CboServerSPOT.Text, CboServerSPOT.Text.Length - pos - 1)

@@ -91,7 +91,7 @@ Partial Public Class FormConnect
 
     'DXClusterNode
     Private SPOTServerName As String
-    Private DevaultServer As String
+    Private DefaultServer As String
     Private SPOTPortNumber As Integer
     Private NetWorkProtocolClient As TcpClient
     Private ServerStream As NetworkStream

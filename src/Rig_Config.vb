@@ -21,19 +21,19 @@ Public Class Rig_Config
         ' Both files are resolved against the current working directory.
         Dim Rig_List As String() = System.IO.File.ReadAllLines("Rig_List.txt")
         CboRIG.Items.Clear()
-        Dim Rig_txt As String
-        Dim Rig_dll As String
-        Dim set_dir As Integer
+        Dim Rig_number As String
+        Dim Rig_name As String
+        Dim tab_pos As Integer
         Dim set_len As Integer
         For r = 0 To Rig_List.Length - 1
             ' Each Rig_List.txt line is "number<Tab>name". Val reads only the leading number, and
             ' the name is everything after the first tab; "123<Tab>Model X" becomes the item
             ' "Model X   [123]".
-            Rig_txt = Val(Rig_List(r)).ToString
-            set_dir = Rig_List(r).IndexOf(vbTab)
-            set_len = Rig_List(r).Length - set_dir
-            Rig_dll = Rig_List(r).Substring(set_dir + 1, set_len - 1)
-            CboRIG.Items.Add(Rig_dll + "   [" + Rig_txt + "]")
+            Rig_number = Val(Rig_List(r)).ToString
+            tab_pos = Rig_List(r).IndexOf(vbTab)
+            set_len = Rig_List(r).Length - tab_pos
+            Rig_name = Rig_List(r).Substring(tab_pos + 1, set_len - 1)
+            CboRIG.Items.Add(Rig_name + "   [" + Rig_number + "]")
         Next
         If (File.Exists("my_rig.txt") = False) Then
             ' Rig_List.txt needs at least one line before the first save.
