@@ -5,8 +5,6 @@ Imports System.Text
 Imports System.IO
 Imports Newtonsoft.Json.Linq
 Partial Public Class FormConnect
-    Inherits System.Windows.Forms.Form
-
     Private Sub TxtDX_Leave(sender As Object, e As EventArgs) Handles TxtDX.Leave
         ' The lookup uses the trimmed text and is case-sensitive, so a call in different case is
         ' not found in station_callsign.
@@ -127,10 +125,9 @@ Partial Public Class FormConnect
         adapter.Fill(data_set, "UnsentQSO")
         Dim data_table As DataTable
         data_table = data_set.Tables("UnsentQSO")
-        Dim sts As String = ""
         ' The table is loaded only to count rows; DELETE runs only when at least one row exists.
         If data_table.Rows.Count > 0 Then
-            Dim teus As String = ExecNonQuery("DELETE FROM UnsentQSO")
+            ExecNonQuery("DELETE FROM UnsentQSO")
         End If
     End Sub
     ''' <summary>
@@ -168,7 +165,7 @@ Partial Public Class FormConnect
     ''' milliseconds pass. It returns False on timeout. Only one string can be awaited at a time.
     ''' </summary>
     Public Function WaitFor(command As String, timeout As Integer) As Boolean
-        WaitForString = New String(CType(command, Char()))
+        WaitForString = command
         WaitForStringEvent.Reset()
         Dim Success As Boolean = False
 
@@ -242,7 +239,7 @@ Partial Public Class FormConnect
             ' The pipe is written only while a client end is connected; GetPipeHandle hands out
             ' that client handle.
             OutputPipe = New AnonymousPipeServerStream(PipeDirection.Out)
-            ReadStart = New String(CType("", Char()))
+            ReadStart = ""
             ' The loop ends when Disconnect clears DoReader; the pipe is closed on that normal
             ' exit and after a read error too.
             While DoReader
@@ -257,7 +254,7 @@ Partial Public Class FormConnect
 
                             ' ReadStart carries text from earlier reads while a WaitFor string is
                             ' pending, so a match split across two reads is still found.
-                            Dim AppendTo As String = New String(ReadStart + New String(System.Text.Encoding.ASCII.GetChars(data, 0, length)))
+                            Dim AppendTo As String = ReadStart + Encoding.ASCII.GetString(data, 0, length)
 
                             If OutputPipe.IsConnected Then
                                 OutputPipe.Write(data, 0, length)
@@ -268,16 +265,16 @@ Partial Public Class FormConnect
                                     WaitForStringEvent.Set()
                                     ' Cleared after a match so the next WaitFor starts from fresh
                                     ' input.
-                                    ReadStart = New String(CType("", Char()))
+                                    ReadStart = ""
                                 Else
-                                    ReadStart = New String(AppendTo)
+                                    ReadStart = AppendTo
                                 End If
                             Else
                                 ' Nothing is awaited, so no text is carried over.
-                                ReadStart = New String(CType("", Char()))
+                                ReadStart = ""
                             End If
                             ' ReadString keeps only the latest chunk, not the whole session.
-                            ReadString = New String(System.Text.Encoding.ASCII.GetChars(data, 0, length))
+                            ReadString = Encoding.ASCII.GetString(data, 0, length)
                         End If
                     Else
                         ' With nothing to read the loop sleeps one second, so output reaches the
@@ -312,17 +309,17 @@ Partial Public Class FormConnect
                 Try
                     Select Case (data(ip + 1))
 
-                        Case CByte(255)    '/* literal 255 */
+                        Case 255    '/* literal 255 */
                             data(op) = data(ip)
                             op += 1
                             ip += 2
                             Exit Select
 
-                        Case CByte(249)    '/* GO AHEAD (end of record) */
+                        Case 249    '/* GO AHEAD (end of record) */
                             ip += 2
                             Exit Select
 
-                        Case CByte(253)    '/* telnet DO command */
+                        Case 253    '/* telnet DO command */
                             ' The reply goes out as the three bytes IAC, reply verb, option,
                             ' rewritten in place in data. Those bytes are skipped, not copied to
                             ' the output.
@@ -335,7 +332,7 @@ Partial Public Class FormConnect
                             ip += 3
                             Exit Select
 
-                        Case CByte(254)    '/* telnet DON'T option */
+                        Case 254    '/* telnet DON'T option */
                             data(ip + 1) = 252 '/* refuse to do *any* option that isn't already */
                             SyncLock ServerStream
                                 ServerStream.Write(data, ip, 3)
@@ -344,7 +341,7 @@ Partial Public Class FormConnect
                             ip += 3
                             Exit Select
 
-                        Case CByte(252)    '/* telnet WON'T option */
+                        Case 252    '/* telnet WON'T option */
                             data(ip + 1) = 254 '/* tell him not to */
                             SyncLock ServerStream
                                 ServerStream.Write(data, ip, 3)
@@ -352,7 +349,7 @@ Partial Public Class FormConnect
                             ip += 3
                             Exit Select
 
-                        Case CByte(251)    '/* telnet WILL option */
+                        Case 251    '/* telnet WILL option */
                             ' Only echo (1) and suppress go-ahead (3) are accepted with DO; every
                             ' other WILL gets DONT.
                             Dim code As Byte = 254 '/* DONT default response */
@@ -360,11 +357,11 @@ Partial Public Class FormConnect
                             Select Case (data(ip + 2))
 
                                 Case 1   '/* Echo */
-                                    code = CByte(253)
+                                    code = 253
                                     Exit Select
 
                                 Case 3   '/* Suppress GoAhead */
-                                    code = CByte(253)
+                                    code = 253
                                     Exit Select
                             End Select
 
@@ -596,7 +593,6 @@ Partial Public Class FormConnect
     Private Sub write_UnsentQSO(UnsentQSO_data As String, status_UnsentQSO As Integer)
         Dim adapter As New SQLiteDataAdapter
         Dim data_set As New DataSet
-        Dim i = 0
         Dim cnn As New SQLiteConnection
         Try
             With cnn
@@ -644,7 +640,6 @@ Partial Public Class FormConnect
 
         Dim adapter As New SQLiteDataAdapter
         Dim data_set As New DataSet
-        Dim i = 0
         Dim cnn As New SQLiteConnection
         Try
             With cnn

@@ -5,8 +5,6 @@ Imports System.Math
 Imports Newtonsoft.Json
 
 Partial Public Class FormConnect
-    Inherits System.Windows.Forms.Form
-
     ''' <summary>
     ''' Parses one packet held in real_data. Packets carrying the app tag checked below are read as
     ''' XML-style tags; anything else is read as ADIF. A tag missing from the packet leaves the
@@ -482,8 +480,6 @@ Partial Public Class FormConnect
 
             ' All spaces are stripped from the whole query string, values included.
             send_online = send_online.Replace(" ", "")
-            Dim cba As String
-            cba = send_online
             Upload_OnAir(send_online)
         End If
         Spot_status_data = 1
@@ -494,12 +490,8 @@ Partial Public Class FormConnect
 
         send_online = send_online.Replace(" ", "")
 
-        Dim cab As String
-        cab = send_online
         Upload_OnAir(send_online)
         My.Computer.Audio.PlaySystemSound(System.Media.SystemSounds.Exclamation)
-        Dim textMessage As String
-        textMessage = "DX " + TxtFreq.Text + " " + TxtDX.Text + " " + TxtMessage.Text
         If Spot_on = True Then
             write_spot_dx(TxtFreq.Text, TxtDX.Text)
         End If

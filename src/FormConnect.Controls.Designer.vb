@@ -1,6 +1,4 @@
 Partial Class FormConnect
-    Inherits System.Windows.Forms.Form
-
     Friend WithEvents LblBuild As Label
     Friend WithEvents TxtQrzAPI As TextBox
     Friend WithEvents Label12 As Label

@@ -4,11 +4,6 @@ Imports System.Net.Sockets
 Imports System.Text
 
 Partial Public Class FormConnect
-    Inherits System.Windows.Forms.Form
-
-    '--- UDP/TCP Constants and variables ---
-    '--- End UDP/TCP Constants and variables ---
-
 #Region "loading program"
     Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         SqliteCon = New SQLiteConnection("Data Source=QSO_Error_log.sqlite ;Version=3;")
@@ -31,7 +26,7 @@ Partial Public Class FormConnect
         LblPCNAME.Text = pcname_
         ' The build stamp is the exe's last write time as a 12-digit yyyyMMddHHmm string, and it
         ' is also written to SelnoRio.txt.
-        LblBuild.Text = Format(File.GetLastWriteTime("SelnoRio.exe").ToString("yyyyMMddHHmm"), "")
+        LblBuild.Text = File.GetLastWriteTime("SelnoRio.exe").ToString("yyyyMMddHHmm")
         Dim build_writer As StreamWriter
         build_writer = New StreamWriter("SelnoRio.txt")
         build_writer.WriteLine(LblBuild.Text)
@@ -100,7 +95,7 @@ Partial Public Class FormConnect
 
         FormLogo.Show()
 
-        LblBuild.Text = Format(File.GetLastWriteTime("SelnoRio.exe").ToString("yyyyMMddHHmm"), "")
+        LblBuild.Text = File.GetLastWriteTime("SelnoRio.exe").ToString("yyyyMMddHHmm")
     End Sub
 #End Region
 
@@ -146,7 +141,7 @@ Partial Public Class FormConnect
                     ' Single quotes are doubled so the stored text can sit inside the SQL string
                     ' literal.
                     isiQSO = "DELETE FROM UnsentQSO WHERE data_UnsentQSO = '" & Strisi_UnsentQSO.Replace("'", "''") & "'"
-                    Dim StrTest As String = ExecNonQuery("DELETE FROM UnsentQSO WHERE data_UnsentQSO = '" & Strisi_UnsentQSO.Replace("'", "''") & "'")
+                    ExecNonQuery(isiQSO)
                 Next
             End If
         End If
@@ -177,7 +172,7 @@ Partial Public Class FormConnect
                 For i = 0 To DataTable.Rows.Count - 1
                     Strisi_UnsentLogs = DataTable.Rows(i)("data_UnsentLogs")
                     isiLogs = "DELETE FROM UnsentLogs WHERE data_UnsentLogs = '" & Strisi_UnsentLogs.Replace("'", "''") & "'"
-                    Dim StrTest As String = ExecNonQuery("DELETE FROM UnsentLogs WHERE data_UnsentLogs = '" & Strisi_UnsentLogs.Replace("'", "''") & "'")
+                    ExecNonQuery(isiLogs)
                 Next
             End If
         End If
@@ -214,7 +209,7 @@ Partial Public Class FormConnect
     Public Sub ReceiveMessages()
 
         Try
-            Dim receiveBytes As [Byte]() = receivingUdpClient.Receive(RemoteIpEndPoint)
+            Dim receiveBytes As Byte() = receivingUdpClient.Receive(RemoteIpEndPoint)
             Invoke(Sub()
                 txtIP.Text = RemoteIpEndPoint.Address.ToString
                 Dim bdata As BitArray = New BitArray(receiveBytes)
@@ -222,13 +217,12 @@ Partial Public Class FormConnect
 
                 real_data = ""
 
-                Dim asciiStr As String = Encoding.Unicode.GetString(receiveBytes)
                 ' The bytes are read as ASCII, and a closing double quote and a line break are always
                 ' appended.
                 real_data &= New String(Encoding.ASCII.GetChars(receiveBytes)) & Chr(34)
                 real_data &= vbCrLf
                 TxtInput.Text = real_data
-                data_in = IIf(real_data <> "", True, False)
+                data_in = real_data <> ""
 
                 PctInternet.Image = Image.FromFile("hijau_.jpg")
 
@@ -259,7 +253,7 @@ Partial Public Class FormConnect
         End Try
     End Sub
 
-#Region "Service Enable Datagram infooooo"
+#Region "Service Enable Datagram"
     Private Sub BtnStart_Click(sender As Object, e As EventArgs) Handles BtnStart.Click
         ' Queued entries are resent before the socket is opened.
         check_UnsentQSO()
@@ -282,7 +276,7 @@ Partial Public Class FormConnect
 
 #End Region
 
-#Region "Service Disable Datagram infoooo"
+#Region "Service Disable Datagram"
     ''' <summary>
     ''' Errors are ignored, for example when the listener was never started.
     ''' </summary>

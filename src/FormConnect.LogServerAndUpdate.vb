@@ -4,17 +4,11 @@ Imports Microsoft.VisualBasic.FileIO
 Imports System.IO.Compression
 
 Partial Public Class FormConnect
-    Inherits System.Windows.Forms.Form
-
     Public Function Upload_Server_melmefen(Send_string As String)
         Dim request As WebRequest
         If ChkLogTXT.Checked = True Then
             Using sw As New StreamWriter("new_Data_JTDX.txt", True)
-                If File.Exists("new_Data_format.txt") Then
-                    sw.WriteLine(Send_string)
-                Else
-                    sw.WriteLine(Send_string)
-                End If
+                sw.WriteLine(Send_string)
             End Using
         End If
         If isForbidden = True Or LblBand.Text = "" Then
@@ -35,7 +29,6 @@ Partial Public Class FormConnect
                 request.Method = "POST"
                 request.ContentType = "application/x-www-form-urlencoded"
                 request.ContentLength = System.Text.Encoding.UTF8.GetByteCount(Send_string)
-                PctInternet.Image = Image.FromFile("hijau_.jpg")
                 PctInternet.Image = Image.FromFile("hijau_.jpg")
                 TxtUnsentQSO.Text = "Level0 Request"
             Catch ex As Exception
@@ -246,7 +239,6 @@ Partial Public Class FormConnect
     End Sub
 
     Private Sub unzip_member()
-        Dim root As String = directory
         Dim zipPath As String = directory + "\MELMEFENMember.zip"
         Dim extractPath As String = directory + "\"
 
@@ -264,7 +256,6 @@ Partial Public Class FormConnect
     End Sub
 
     Private Sub unzip_Files()
-        Dim root As String = directory
         Dim zipPath As String = directory + "\SelnoRioSetup.zip"
         Dim extractPath As String = directory + "\New"
 
@@ -422,9 +413,9 @@ Partial Public Class FormConnect
 
         Dim end_date As Date
         end_date = FormEvent.DTP_Stop.Value
-        Dim dateDifference As String = end_date.Subtract(Now.ToUniversalTime).Days.ToString
-        If Int(Val(dateDifference)) > 0 Then
-            LblEnd.Text = Int(Val(dateDifference)).ToString + " Days to end" + vbCrLf + end_date.Subtract(Now.ToUniversalTime).ToString("hh\:mm\:ss")
+        Dim dateDifference As Integer = end_date.Subtract(Now.ToUniversalTime).Days
+        If dateDifference > 0 Then
+            LblEnd.Text = dateDifference.ToString + " Days to end" + vbCrLf + end_date.Subtract(Now.ToUniversalTime).ToString("hh\:mm\:ss")
         Else
             LblEnd.Text = end_date.Subtract(Now.ToUniversalTime).ToString("hh\:mm\:ss") + " to end"
         End If
@@ -521,8 +512,7 @@ Partial Public Class FormConnect
         If key_hrdlog = "" Then
             Return True
         End If
-        Dim key_hrd As String = key_hrdlog
-        Dim BuildStr As String = "Callsign=" + TxtCallSign.Text + "&Code=" + key_hrd + "&App=" + app_version + "&ADIFData=" + Web.HttpUtility.UrlEncode(QSOAdif)
+        Dim BuildStr As String = "Callsign=" + TxtCallSign.Text + "&Code=" + key_hrdlog + "&App=" + app_version + "&ADIFData=" + Web.HttpUtility.UrlEncode(QSOAdif)
 
         Dim request As WebRequest
         Try

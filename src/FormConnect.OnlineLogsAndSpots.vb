@@ -11,8 +11,6 @@ Imports System.Net.Mail
 Imports System.Net.Http
 Imports System.Net.Http.Headers
 Partial Public Class FormConnect
-    Inherits Form
-
     Public Function Upload_clublog(QSOAdif As String)
 
         If internet Then
@@ -139,7 +137,7 @@ Partial Public Class FormConnect
         If internet Then
             load_key()
             If qrz_api = "" Then Exit Function
-            Dim post_data As String = "KEY=" & qrz_api & "&ACTION=INSERT&ADIF=" & HttpUtility.UrlEncode(QSOAdif) & Chr(13) & Chr(10)
+            Dim post_data As String = "KEY=" & qrz_api & "&ACTION=INSERT&ADIF=" & HttpUtility.UrlEncode(QSOAdif) & vbCrLf
             Dim request As WebRequest = Net.WebRequest.Create("https://logbook.qrz.com/api")
             request.Timeout = 5000
             request.Method = "POST"
@@ -193,8 +191,7 @@ Partial Public Class FormConnect
 
     Private Sub BtnSaveServer_Click(sender As Object, e As EventArgs) Handles BtnSaveServer.Click
         Dim fs As New StreamWriter("Server.txt")
-        Dim i_ As String = TxtServer.Text & ":" & TxtPort.Text
-        fs.WriteLine(i_)
+        fs.WriteLine(TxtServer.Text & ":" & TxtPort.Text)
         fs.Close()
         server_name = TxtServer.Text & ":" & TxtPort.Text
     End Sub
@@ -230,7 +227,7 @@ Partial Public Class FormConnect
         Catch exc As Exception
             server_off = True
             Dim strHostName = Dns.GetHostName()
-            Dim ipAddress As [String] = System.Net.Dns.GetHostEntry(strHostName).AddressList(0).ToString()
+            Dim ipAddress As String = System.Net.Dns.GetHostEntry(strHostName).AddressList(0).ToString()
             GetExternalIP = ipAddress
             Exit Function
         End Try
@@ -416,8 +413,6 @@ Partial Public Class FormConnect
             Exit Sub
         End If
 
-        Dim Spot_string_dx As String = "DX " & TxtFreq.Text & " " & TxtDX.Text & " " & TxtMessage.Text & "-" & CboMode.Text
-
         If Spot_on Then write_spot_dx(TxtFreq.Text, TxtDX.Text)
 
         If TxtMyCall.Text <> _de Or TxtDX.Text <> _dx Or TxtFreq.Text <> _freq Or CboMode.Text <> _mode Then
@@ -517,12 +512,7 @@ Partial Public Class FormConnect
             Dim token_pos As Integer = InStr(log_line, "&token=")
             If token_pos > 0 Then log_line = Strings.Left(log_line, token_pos - 1)
             Using sw As StreamWriter = New StreamWriter("new_spot.txt", True)
-                If File.Exists("new_spot.txt") Then
-                    ' Dont rewrite the log file, just add to it
-                    sw.WriteLine(log_line)
-                Else
-                    sw.WriteLine(log_line)
-                End If
+                sw.WriteLine(log_line)
             End Using
         End If
         Dim request As WebRequest

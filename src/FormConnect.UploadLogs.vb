@@ -11,10 +11,6 @@ Imports System.Net.NetworkInformation
 Imports System.Security.Permissions
 
 Partial Public Class FormConnect
-    Inherits System.Windows.Forms.Form
-
-    'Dodana przez Projektanta formularzy systemu Windows
-
     ''' <summary>
     ''' Does nothing when isForbidden is set or internet is False. An empty adif_line means the
     ''' record is built from the current contact fields.

@@ -39,7 +39,7 @@ Partial Public Class FormConnect
     ''' Same local-time format as curr_session. The two are taken separately during construction, so
     ''' they can differ by a second.
     ''' </summary>
-    Private _start As String = Format(Now, "yyyyMMddHHmmss").ToString
+    Private _start As String = Format(Now, "yyyyMMddHHmmss")
     Private data_in As Boolean = False
 
     Public directory As String = My.Application.Info.DirectoryPath

@@ -56,9 +56,9 @@ Public Class Rig_Config
         Else
             ' Line order is port, rig ID, item text, baud rate, and must match both writers.
             readr = System.IO.File.ReadAllLines("my_rig.txt")
-            CboRIG.Text = readr(2).ToString
-            CboPort.Text = readr(0).ToString
-            CboBaudRate.Text = readr(3).ToString
+            CboRIG.Text = readr(2)
+            CboPort.Text = readr(0)
+            CboBaudRate.Text = readr(3)
         End If
         CboRIG.DropDownStyle = ComboBoxStyle.DropDownList
         CboBaudRate.DropDownStyle = ComboBoxStyle.DropDownList
